@@ -108,6 +108,7 @@ Public Class cctDomainUpDownText
         objDataTable = mfnc_objDataTable()
 
         '' Itemオブジェクトを初期化
+        Me.SelectedIndex = -1
         Me.Items.Clear()
 
         '' 背景色を無色にする

@@ -10,7 +10,7 @@ Public Class cctCheckBoxListText
 	Private m_strItem As String
 	Private m_intShowCode As Integer = -1			'コードを表示しないデフォルト
 	Private m_strCode As String()		 			'コード
-	Private m_intControlCNT As Integer = 0		'項目数
+	Private m_intControlCNT As Integer = -1	'項目数
 	Private m_blnChecked As Boolean()				'コントロール選択有無
 	Private m_blnRepeatDirection As Boolean = False		'コントロールの表示方向デフォルト(True=横,False=縦)
 	Private m_intVerticalInterval As Integer = 0		'縦方向の間隔
@@ -84,7 +84,6 @@ Public Class cctCheckBoxListText
 	'*****************************************************************
 	Private Sub msub_setValue()
 		'コントロール初期化
-		Me.SuspendLayout()
 		Dim i As Integer
 		Dim intLen As Integer
 		Dim objTable As DataTable = mfnc_objDataTable
@@ -157,7 +156,6 @@ Public Class cctCheckBoxListText
 				End If
 			Next i
 		End If
-		Me.ResumeLayout()
 
 	End Sub
 
