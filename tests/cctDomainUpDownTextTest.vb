@@ -22,12 +22,15 @@ Public Class cctDomainUpDownTextTest
     End Sub
 
     <Fact>
-    Public Sub Item_OddOrBlank_LeavesNoEntries()
+    Public Sub Item_OddBlankOrNothing_LeavesNoEntries()
         Dim ctl As New cctDomainUpDownText()
         ctl.Item = "A01,Apple,B2"
         Assert.Empty(Texts(ctl))
         ctl.Item = "A01,Apple"
         ctl.Item = "  "
+        Assert.Empty(Texts(ctl))
+        ctl.Item = "A01,Apple"
+        ctl.Item = Nothing
         Assert.Empty(Texts(ctl))
     End Sub
 

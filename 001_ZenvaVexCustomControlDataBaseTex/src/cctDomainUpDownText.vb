@@ -42,8 +42,8 @@ Public Class cctDomainUpDownText
         Dim objDataTable As DataTable
 
         '' 引数が空の場合
-        If m_strItem.Trim() = "" Then
-            ' Empty or blank input yields Nothing, and the caller then leaves the list empty.
+        If m_strItem Is Nothing OrElse m_strItem.Trim() = "" Then
+            ' Nothing, empty or blank input yields Nothing, and the caller then leaves the list empty.
             Return Nothing
         End If
 
