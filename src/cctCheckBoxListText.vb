@@ -27,7 +27,7 @@ Public Class cctCheckBoxListText
 	'************************************************************
 	Private Function mfnc_objDataTable() As DataTable
 		Dim strALL() As String
-		Dim i As Integer, intControlCNT As Integer = -1			'項目数
+		Dim i As Integer
 		Dim objColumn As DataColumn
 		Dim objRow As DataRow
 		Dim objTable As DataTable
@@ -91,8 +91,7 @@ Public Class cctCheckBoxListText
 		Dim intLeft As Integer = 0
 		Dim strTemp As String = ""
 		Dim strTemp2 As String = ""
-		Dim objBackColor As System.Drawing.Color = Nothing
-		Me.BackColor = objBackColor
+		Me.BackColor = System.Drawing.Color.Empty
 
 		'既存のチェックボックスを削除
 		For i = Me.Controls.Count - 1 To 0 Step -1
@@ -129,7 +128,7 @@ Public Class cctCheckBoxListText
 				m_strCode(i) = objTable.Rows(i)(0).ToString.Trim
 				chk = New System.Windows.Forms.CheckBox()
 				Me.Controls.Add(chk)
-				AddHandler chk.Click, AddressOf btn_Click
+				AddHandler chk.Click, AddressOf chk_Click
 				chk.Tag = i
 				strTemp = m_strCode(i)
 				strTemp2 = objTable.Rows(i)(1).ToString.Trim
@@ -148,18 +147,18 @@ Public Class cctCheckBoxListText
 				If m_blnRepeatDirection = True Then		'横
 					chk.Top = 0
 					chk.Left = intLeft
-					intLeft += CInt(chk.Width) + m_intHorizontalInterval
+					intLeft += chk.Width + m_intHorizontalInterval
 				Else	   			 					'縦
 					chk.Left = 0
 					chk.Top = intTop
-					intTop += CInt(chk.Height) + m_intVerticalInterval
+					intTop += chk.Height + m_intVerticalInterval
 				End If
 			Next i
 		End If
 
 	End Sub
 
-	Private Sub btn_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub chk_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 		Dim chk As CheckBox = CType(sender, CheckBox)
 		' Checked state is tracked by toggling on each Click, indexed by Tag.
 		If m_blnChecked(CInt(chk.Tag)) = True Then
