@@ -35,7 +35,6 @@ Public Class cctDomainUpDownText
     '*****************************************************************************
     Private Function mfnc_objDataTable() As DataTable
         Dim i As Integer
-        Dim intCount As Integer = -1
         Dim strSplitItem As String()
         Dim objColumn As DataColumn
         Dim objRow As DataRow
@@ -47,9 +46,7 @@ Public Class cctDomainUpDownText
             Return Nothing
         End If
 
-        Dim c As Char() = New Char(0) {}
-        c(0) = ","c
-        strSplitItem = m_strItem.Split(c)
+        strSplitItem = m_strItem.Split(","c)
 
         '' 引数の数が偶数ではない場合
         If Int(strSplitItem.Length / 2) * 2 <> strSplitItem.Length Then
